@@ -149,7 +149,7 @@ Public Class PELLARELXporterInit
 						pushButtonA1.SetContextualHelp(h2)
 
 						Dim pushButtonA2 As PushButton = CType(panel1.AddItem(pushButtonData2), PushButton)
-						pushButtonA2.ToolTip = strTooltipMessageS1
+						pushButtonA2.ToolTip = strTooltipMessageP1
 
 						pushButtonA2.LargeImage = GetImageStream(strImageNameP2)
 						pushButtonA2.Image = GetImageStream(strImageNameP2)
@@ -157,7 +157,7 @@ Public Class PELLARELXporterInit
 						pushButtonA2.SetContextualHelp(h2)
 
 						Dim pushButtonA3 As PushButton = CType(panel1.AddItem(pushButtonData3), PushButton)
-						pushButtonA3.ToolTip = strTooltipMessageS1
+						pushButtonA3.ToolTip = strTooltipMessageV1
 
 						pushButtonA3.LargeImage = GetImageStream(strImageNameV2)
 						pushButtonA3.Image = GetImageStream(strImageNameV2)
@@ -214,14 +214,14 @@ Public Class PELLARELXporterInit
 				pushButtonA1.SetContextualHelp(h1)
 
 				Dim pushButtonB As PushButton = CType(allItems(1), PushButton)
-				pushButtonB.ToolTip = strTooltipMessageS1
+				pushButtonB.ToolTip = strTooltipMessageP1
 				pushButtonB.LargeImage = GetImageStream(strImageNameP2)
 				pushButtonB.Image = GetImageStream(strImageNameP2)
 				h1 = New ContextualHelp(ContextualHelpType.Url, "http://help.vendor.example/support/xporter-interface-overview/")
 				pushButtonB.SetContextualHelp(h1)
 
                 Dim pushButtonC As PushButton = CType(allItems(2), PushButton)
-                pushButtonC.ToolTip = strTooltipMessageS1
+                pushButtonC.ToolTip = strTooltipMessageV1
                 pushButtonC.LargeImage = GetImageStream(strImageNameV2)
                 pushButtonC.Image = GetImageStream(strImageNameV2)
                 h1 = New ContextualHelp(ContextualHelpType.Url, "http://help.vendor.example/support/xporter-interface-overview/")
@@ -289,7 +289,7 @@ Public Class PELLARELXporterInit
 			Next e
 
 			For Each e In zip
-				e.Extract(ZipExtractFolder, True)
+				e.Extract(ZipExtractFolder, ExtractExistingFileAction.OverwriteSilently)
 			Next e
 		Catch ex As Exception
 			MsgBox(ex.ToString, MsgBoxStyle.Critical)
