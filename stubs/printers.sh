@@ -10,7 +10,7 @@ if ! command -v cupsd >/dev/null || ! command -v lpadmin >/dev/null || [ ! -e /u
 fi
 ppd=/usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd
 stop_cupsd() { pkill -x cupsd || true; while pgrep -x cupsd >/dev/null; do sleep 0.2; done; }
-start_cupsd() { cupsd; until lpstat -r >/dev/null 2>&1; do sleep 0.2; done; }
+start_cupsd() { cupsd; until lpstat -r 2>/dev/null | grep -qx "scheduler is running"; do sleep 0.2; done; }
 stop_cupsd
 start_cupsd
 for queue in PDF Draft; do
