@@ -15,10 +15,7 @@ Namespace DevExpress.XtraEditors.Controls
     End Enum
 
     Public Class EditorButton
-        Public ReadOnly Property Kind As ButtonPredefines
-
         Public Sub New(kind As ButtonPredefines)
-            Me.Kind = kind
         End Sub
     End Class
 

@@ -1,6 +1,6 @@
 ' Stand-in for the Revit host's API: Revit is a host program that is not rebuilt. It holds only the
-' members that PELLARELXporterInit calls. The ribbon keeps its tabs, panels and buttons in memory,
-' and a dialog's event arguments record the result that a handler overrides it with.
+' members that PELLARELXporterInit calls. The ribbon keeps its tabs and panels in memory, and a
+' dialog's event arguments record the result that a handler overrides it with.
 Imports System.Windows.Media
 
 Namespace Autodesk.Revit.Attributes
@@ -66,36 +66,17 @@ Namespace Autodesk.Revit.UI
     End Class
 
     Public Class ContextualHelp
-        Public ReadOnly Property HelpType As ContextualHelpType
-        Public ReadOnly Property HelpPath As String
-
         Public Sub New(helpType As ContextualHelpType, helpPath As String)
-            Me.HelpType = helpType
-            Me.HelpPath = helpPath
         End Sub
     End Class
 
     Public Class PushButtonData
-        Public ReadOnly Property Name As String
-        Public ReadOnly Property Text As String
-        Public ReadOnly Property AssemblyName As String
-        Public ReadOnly Property ClassName As String
-
         Public Sub New(name As String, text As String, assemblyName As String, className As String)
-            Me.Name = name
-            Me.Text = text
-            Me.AssemblyName = assemblyName
-            Me.ClassName = className
         End Sub
     End Class
 
     Public Class RibbonItem
-        Public ReadOnly Property Name As String
         Public Property ToolTip As String
-
-        Friend Sub New(name As String)
-            Me.Name = name
-        End Sub
     End Class
 
     Public Class PushButton
@@ -103,10 +84,6 @@ Namespace Autodesk.Revit.UI
         Public Property LargeImage As ImageSource
         Public Property Image As ImageSource
         Public Property ContextualHelp As ContextualHelp
-
-        Friend Sub New(data As PushButtonData)
-            MyBase.New(data.Name)
-        End Sub
 
         Public Sub SetContextualHelp(help As ContextualHelp)
             ContextualHelp = help
@@ -116,7 +93,6 @@ Namespace Autodesk.Revit.UI
     Public Class RibbonPanel
         Public ReadOnly Property Name As String
         Public Property Title As String
-        Public ReadOnly Property Items As New List(Of RibbonItem)
 
         Friend Sub New(name As String)
             Me.Name = name
@@ -124,9 +100,7 @@ Namespace Autodesk.Revit.UI
         End Sub
 
         Public Function AddItem(data As PushButtonData) As RibbonItem
-            Dim button As New PushButton(data)
-            Items.Add(button)
-            Return button
+            Return New PushButton()
         End Function
 
         Public Function AddStackedItems(data1 As PushButtonData, data2 As PushButtonData, data3 As PushButtonData) As List(Of RibbonItem)
