@@ -116,6 +116,11 @@ Public Class SetPDFPrinterTests
         StorePrinter("Xporter\2018", "PDF")
         Open()
         Pick("PELLAREL Xporter", 2018)
+        ' Set right after opening, before any printer was ticked.
+        Find(Of SimpleButton)("sbSetPDFPrinter").PerformClick()
+        Assert.Equal("", Registry.CurrentUser.OpenSubKey("SOFTWARE\PELLAREL Tools\Xporter\2018\Settings\PDF Export").GetValue("Printer"))
+
+        StorePrinter("Xporter\2018", "PDF")
         Tick("PDF", True)
         Tick("PDF", False)
         Find(Of SimpleButton)("sbSetPDFPrinter").PerformClick()

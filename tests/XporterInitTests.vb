@@ -35,6 +35,12 @@ Public Class XporterInitTests
         Assert.IsAssignableFrom(Of IExternalApplication)(application)
         Dim images As String() = {"PELLAREL_Xporter_Ribbon_32x32_96.png", "PELLAREL_Xporter_Ribbon_16x16_96.png", "PELLAREL_Xporter_PRO_Star_16x16_96.png", "PELLAREL_Xporter_PRO_Sheet_16x16_96.png", "PELLAREL_XP_View_16x16_96.png"}
         Assert.Subset(New HashSet(Of String)(addIn.GetManifestResourceNames()), New HashSet(Of String)(images))
+        ' The same images as bitmaps, through the add-in's own My.Resources.
+        Dim resources As Type = addIn.GetType("PELLAREL.My.Resources.Resources", True)
+        For Each image As String In images
+            Dim bitmap As Object = resources.GetProperty(Path.GetFileNameWithoutExtension(image), BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+            Assert.IsType(Of System.Drawing.Bitmap)(bitmap)
+        Next
     End Sub
 
     <Fact>

@@ -140,7 +140,9 @@ Public Class PELLARELXporterInit
 					Case strTab2.ToUpper()
 						Found2 = True
 						panel1 = panel
-						Dim pushButtonA1 As PushButton = CType(panel1.AddItem(pushButtonData1), PushButton)
+						' create vertical stacked buttons in the panel
+						Dim allItems As List(Of RibbonItem) = panel1.AddStackedItems(pushButtonData1, pushButtonData2, pushButtonData3)
+						Dim pushButtonA1 As PushButton = CType(allItems(0), PushButton)
 						pushButtonA1.ToolTip = strTooltipMessageS1
 
 						pushButtonA1.LargeImage = GetImageStream(strImageNameS2)
@@ -148,7 +150,7 @@ Public Class PELLARELXporterInit
 						Dim h2 As New ContextualHelp(ContextualHelpType.Url, "http://help.vendor.example/support/xporter-interface-overview/")
 						pushButtonA1.SetContextualHelp(h2)
 
-						Dim pushButtonA2 As PushButton = CType(panel1.AddItem(pushButtonData2), PushButton)
+						Dim pushButtonA2 As PushButton = CType(allItems(1), PushButton)
 						pushButtonA2.ToolTip = strTooltipMessageP1
 
 						pushButtonA2.LargeImage = GetImageStream(strImageNameP2)
@@ -156,7 +158,7 @@ Public Class PELLARELXporterInit
 						h2 = New ContextualHelp(ContextualHelpType.Url, "http://help.vendor.example/support/xporter-interface-overview/")
 						pushButtonA2.SetContextualHelp(h2)
 
-						Dim pushButtonA3 As PushButton = CType(panel1.AddItem(pushButtonData3), PushButton)
+						Dim pushButtonA3 As PushButton = CType(allItems(2), PushButton)
 						pushButtonA3.ToolTip = strTooltipMessageV1
 
 						pushButtonA3.LargeImage = GetImageStream(strImageNameV2)
@@ -164,8 +166,6 @@ Public Class PELLARELXporterInit
 						h2 = New ContextualHelp(ContextualHelpType.Url, "http://help.vendor.example/support/xporter-interface-overview/")
 						pushButtonA3.SetContextualHelp(h2)
 
-						' create vertical stacked buttons in the panel
-						panel1.AddStackedItems(pushButtonData1, pushButtonData2, pushButtonData3)
 						Exit For
 				End Select
 			Next
@@ -279,18 +279,19 @@ Public Class PELLARELXporterInit
 	''' </summary>
 	Private Shared Function unzipfile(ByVal ZipExtractFolder As String, ByVal ZipFileToExtract As String) As Boolean
 		Try
-			Dim zip As ZipFile = ZipFile.Read(ZipFileToExtract)
-			Dim e As ZipEntry
+			Using zip As ZipFile = ZipFile.Read(ZipFileToExtract)
+				Dim e As ZipEntry
 
-			For Each e In zip
-				If Not IsInsideFolder(ZipExtractFolder, e.FileName) Then
-					Throw New InvalidDataException("Archive entry '" & e.FileName & "' lies outside the target folder.")
-				End If
-			Next e
+				For Each e In zip
+					If Not IsInsideFolder(ZipExtractFolder, e.FileName) Then
+						Throw New InvalidDataException("Archive entry '" & e.FileName & "' lies outside the target folder.")
+					End If
+				Next e
 
-			For Each e In zip
-				e.Extract(ZipExtractFolder, ExtractExistingFileAction.OverwriteSilently)
-			Next e
+				For Each e In zip
+					e.Extract(ZipExtractFolder, ExtractExistingFileAction.OverwriteSilently)
+				Next e
+			End Using
 		Catch ex As Exception
 			MsgBox(ex.ToString, MsgBoxStyle.Critical)
 			Return False
@@ -324,13 +325,11 @@ Public Class PELLARELXporterInit
 		Dim parentKey As RegistryKey, rkApp As RegistryKey
 
 		If HKCU = True Then
-			If Registry.CurrentUser.OpenSubKey("SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True) Is Nothing Then
+			rkApp = Registry.CurrentUser.OpenSubKey("SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True)
+			If rkApp Is Nothing Then
 				parentKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
 				rkApp = parentKey.CreateSubKey(PELLARELXporterInit.regpath & "\" & subpath)
 				parentKey.Close()
-			Else
-				rkApp = Registry.CurrentUser.OpenSubKey("SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True)
-
 			End If
 		Else
 			' Elevation is checked on every call, so the same user can read and write different
@@ -338,23 +337,19 @@ Public Class PELLARELXporterInit
 			Dim principal As WindowsPrincipal = New WindowsPrincipal(WindowsIdentity.GetCurrent())
 			If principal.IsInRole(WindowsBuiltInRole.Administrator) = False Then
 				'User is NOT Admin
-				If Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True) Is Nothing Then
+				rkApp = Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True)
+				If rkApp Is Nothing Then
 					parentKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\", True)
 					rkApp = parentKey.CreateSubKey(PELLARELXporterInit.regpath & "\" & subpath)
 					parentKey.Close()
 
-				Else
-					rkApp = Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True)
-
 				End If
 			Else
-				If Registry.LocalMachine.OpenSubKey("SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True) Is Nothing Then
+				rkApp = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True)
+				If rkApp Is Nothing Then
 					parentKey = Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
 					rkApp = parentKey.CreateSubKey(PELLARELXporterInit.regpath & "\" & subpath)
 					parentKey.Close()
-				Else
-					rkApp = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & PELLARELXporterInit.regpath & "\" & subpath, True)
-
 				End If
 			End If
 		End If

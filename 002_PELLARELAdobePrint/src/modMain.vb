@@ -25,7 +25,7 @@ Module modMain
 
         If Not tempdir.EndsWith("\") Then tempdir = tempdir & "\"
 
-        exportfileName = tempdir & "PELLARELAdobePDF_" & Now.ToString("yyyyMMddhhmmss")
+        exportfileName = tempdir & "PELLARELAdobePDF_" & Now.ToString("yyyyMMddHHmmss")
         pdffileName = exportfileName & ".pdf"
         inputfileName = exportfileName & ".txt"
 

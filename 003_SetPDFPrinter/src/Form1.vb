@@ -42,10 +42,12 @@ Public Class Form1
         cbPDFPrintername.Properties.Items.Clear()
         cklbPDFPrinters.Items.Clear()
         Try
-            Dim searcher As New ManagementObjectSearcher("SELECT * from Win32_Printer")
-            For Each objPrinter In searcher.Get
-                cklbPDFPrinters.Items.Add(objPrinter.GetPropertyValue("Name"))
-            Next
+            Using searcher As New ManagementObjectSearcher("SELECT * from Win32_Printer"), printers As ManagementObjectCollection = searcher.Get
+                For Each objPrinter In printers
+                    cklbPDFPrinters.Items.Add(objPrinter.GetPropertyValue("Name"))
+                    objPrinter.Dispose()
+                Next
+            End Using
         Catch ex As Exception
 
         End Try
@@ -77,7 +79,7 @@ Public Class Form1
                 regpath = "PELLAREL Tools\Xporter Pro\" & productrelease
         End Select
 
-        SaveReg(True, "Settings\PDF Export", "Printer", cbPDFPrintername.EditValue.ToString)
+        SaveReg(True, "Settings\PDF Export", "Printer", Convert.ToString(cbPDFPrintername.EditValue))
         ' This is read back from the registry so the label shows what was actually stored.
         lbPDFPrinterCurrent.Text = ReadReg(True, "Settings\PDF Export", "Printer")
         ' Runs after productrelease is updated above, since the folder name depends on it.
@@ -146,34 +148,31 @@ Public Class Form1
         Dim keySub As RegistryKey
         Dim isadmin As Boolean
         If HKCU = True Then
-            If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True) Is Nothing Then
+            keySub = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
+            If keySub Is Nothing Then
                 rootKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
                 ' CreateSubKey creates every missing level in one call, e.g. PELLAREL
                 ' Tools\Xporter\2018\Settings\PDF Export.
                 keySub = rootKey.CreateSubKey(regpath & "\" & subpath)
                 rootKey.Close()
-            Else
-                keySub = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
             End If
         Else
             Dim currentIdentity As WindowsIdentity = WindowsIdentity.GetCurrent
             Dim currentPrincipal As WindowsPrincipal = New WindowsPrincipal(currentIdentity)
             isadmin = currentPrincipal.IsInRole(WindowsBuiltInRole.Administrator)
             If isadmin = False Then
-                If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & regpath & "\" & subpath, True) Is Nothing Then
+                keySub = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & regpath & "\" & subpath, True)
+                If keySub Is Nothing Then
                     rootKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\", True)
                     keySub = rootKey.CreateSubKey(regpath & "\" & subpath)
                     rootKey.Close()
-                Else
-                    keySub = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & regpath & "\" & subpath, True)
                 End If
             Else
-                If Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True) Is Nothing Then
+                keySub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
+                If keySub Is Nothing Then
                     rootKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
                     keySub = rootKey.CreateSubKey(regpath & "\" & subpath)
                     rootKey.Close()
-                Else
-                    keySub = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
                 End If
             End If
         End If
