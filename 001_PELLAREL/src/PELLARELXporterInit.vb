@@ -51,7 +51,7 @@ Public Class PELLARELXporterInit
 		Try
 			' Localize all so can be changed
 			Dim strAssemblyFile As String = "PELLAREL_Xporter.dll"
-			Dim strAssemblyLocation As String = "BravaRix.dll"
+			Dim strAddInAssemblyFile As String = "BravaRix.dll"
 			Dim strAssemblyXPclass As String = "PELLARELXporter.clStart" 'class
 			Dim strAssemblyXPLongName As String = "PELLAREL Xporter"
 			Dim strAssemblyXPShortName As String = "PELLAREL Xporter"
@@ -78,16 +78,16 @@ Public Class PELLARELXporterInit
 			' This is where the localize starts
 
 
-			Dim strTab1 As String = "PELLAREL Xporter"  ' Should be "Add-ins", "Modify", or create a custom tab
-			Dim strTab2 As String = "PELLAREL Xporter Export Shortcuts"  ' Should be "Add-ins", "Modify", or create a custom tab
-			Dim strPanel2 As String = "Export Shortcuts"
+			Dim strPanelName1 As String = "PELLAREL Xporter"
+			Dim strPanelName2 As String = "PELLAREL Xporter Export Shortcuts"
+			Dim strPanelTitle2 As String = "Export Shortcuts"
 
-			Dim strAssemblyLocaion As String = [GetType]().Assembly.Location
+			Dim strAssemblyLocation As String = [GetType]().Assembly.Location
 			' The buttons load their commands from a sibling assembly. For example,
 			' "...\Addins\BravaRix.dll" becomes "...\Addins\PELLAREL_Xporter.dll". Replace is
 			' case-sensitive, so a differently cased file name leaves this assembly's own path in
 			' aName.
-			Dim aName = strAssemblyLocaion.Replace(strAssemblyLocation, strAssemblyFile)
+			Dim aName = strAssemblyLocation.Replace(strAddInAssemblyFile, strAssemblyFile)
 
 			Dim Found1 As Boolean = False
 			Dim Found2 As Boolean = False
@@ -95,21 +95,21 @@ Public Class PELLARELXporterInit
 			' Collect if panel was found
 			Dim panel1 As RibbonPanel
 			Dim strTabName As String = "PELLAREL Tools"
-			Dim ribbonPanels As List(Of RibbonPanel) = Nothing, Prepop As Boolean = True
-			Dim X As Boolean = False
+			Dim ribbonPanels As List(Of RibbonPanel) = Nothing, TabExisted As Boolean = True
+			Dim UseAddInsTab As Boolean = False
 
 			' GetRibbonPanels throws when the tab does not exist yet. The tab is created only in
 			' that case.
 			Try
 				ribbonPanels = app.GetRibbonPanels(strTabName)
 			Catch ex As Exception
-				Prepop = False
+				TabExisted = False
 				Try
 					app.CreateRibbonTab(strTabName)
 					ribbonPanels = app.GetRibbonPanels(strTabName)
 				Catch exx As Autodesk.Revit.Exceptions.InvalidOperationException
 					ribbonPanels = app.GetRibbonPanels(Autodesk.Revit.UI.Tab.AddIns)
-					X = True
+					UseAddInsTab = True
 				End Try
 			End Try
 
@@ -125,7 +125,7 @@ Public Class PELLARELXporterInit
 				' Panel names are compared without regard to case, so an existing panel with the
 				' same name is reused rather than duplicated.
 				Select Case panel.Name.ToUpper()
-					Case strTab1.ToUpper()
+					Case strPanelName1.ToUpper()
 						Found1 = True
 						panel1 = panel
 						' Add the 1st push button to the panel
@@ -137,7 +137,7 @@ Public Class PELLARELXporterInit
 						pushButton.SetContextualHelp(h1)
 
 
-					Case strTab2.ToUpper()
+					Case strPanelName2.ToUpper()
 						Found2 = True
 						panel1 = panel
 						' create vertical stacked buttons in the panel
@@ -175,10 +175,10 @@ Public Class PELLARELXporterInit
 			' tab the panels were read from.
 			If Found1 = False Then
 				' panel was not found so create one
-				If X = True Then
-					panel1 = app.CreateRibbonPanel(Autodesk.Revit.UI.Tab.AddIns, strTab1)
+				If UseAddInsTab = True Then
+					panel1 = app.CreateRibbonPanel(Autodesk.Revit.UI.Tab.AddIns, strPanelName1)
 				Else
-					panel1 = app.CreateRibbonPanel(strTabName, strTab1)
+					panel1 = app.CreateRibbonPanel(strTabName, strPanelName1)
 
 				End If
 				panel1.Title = ""
@@ -194,12 +194,12 @@ Public Class PELLARELXporterInit
 
 			If Found2 = False Then
                 ' panel was not found so create one
-                If X = True Then
-                    panel1 = app.CreateRibbonPanel(Autodesk.Revit.UI.Tab.AddIns, strTab2)
+                If UseAddInsTab = True Then
+                    panel1 = app.CreateRibbonPanel(Autodesk.Revit.UI.Tab.AddIns, strPanelName2)
                 Else
-                    panel1 = app.CreateRibbonPanel(strTabName, strTab2)
+                    panel1 = app.CreateRibbonPanel(strTabName, strPanelName2)
                 End If
-                panel1.Title = strPanel2
+                panel1.Title = strPanelTitle2
 				' AddStackedItems returns the items in the order given, so indexes 0, 1 and 2 are
 				' the Current, Sheets and Views buttons.
 				Dim allItems As List(Of RibbonItem) = panel1.AddStackedItems _
@@ -260,9 +260,9 @@ Public Class PELLARELXporterInit
 	''' The name must match the embedded resource name exactly. When no resource is found the
 	''' function returns Nothing, and the button shows no image.
 	''' </summary>
-	Private Function GetImageStream(ByVal ImageFullPath As String) As ImageSource
+	Private Function GetImageStream(ByVal ImageName As String) As ImageSource
 		' must be png as set in project debug file with an embedded resource link to the file
-		Dim s As IO.Stream = My.Application.GetType.Assembly.GetManifestResourceStream(ImageFullPath)
+		Dim s As IO.Stream = My.Application.GetType.Assembly.GetManifestResourceStream(ImageName)
 		If s IsNot Nothing Then
 			Dim decoder As New PngBitmapDecoder(s, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.Default)
 			Return decoder.Frames(0)
