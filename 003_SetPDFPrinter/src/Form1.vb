@@ -185,7 +185,7 @@ Public Class Form1
     ''' </summary>
     Public Function ReadReg(ByVal HKCU As Boolean, ByVal subpath As String, ByVal keystr As String, Optional ByVal Defvalue As String = "") As String
         Dim keySub As RegistryKey
-        Dim secret As Object
+        Dim retvalue As Object
         If HKCU = True Then
             keySub = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, False)
         Else
@@ -204,13 +204,13 @@ Public Class Form1
             Return Defvalue
         Else
             If keySub.GetValue(keystr) Is Nothing = False Then
-                secret = keySub.GetValue(keystr)
+                retvalue = keySub.GetValue(keystr)
             Else
-                secret = Defvalue
+                retvalue = Defvalue
             End If
         End If
         keySub.Close()
-        Return CType(secret, String)
+        Return CType(retvalue, String)
     End Function
 
     Private Sub RadioGroup1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles rgProduct.SelectedIndexChanged
