@@ -138,7 +138,7 @@ Module modMain
         Return userSID
     End Function
 
-    Public Sub AdobePDFPrinterJobControlTestPrint(exportfileName As String)
+    Public Sub AdobePDFPrinterJobControlTestPrint(pdffileName As String)
         Dim userSID As String = GetUserSID()
         Dim rKey As RegistryKey
         ' An empty SID means the account lookup failed, so the current-user hive is used instead
@@ -157,7 +157,7 @@ Module modMain
                 Try
                     ' The value name is the full path of this executable and the data is the PDF
                     ' path. Write failures are ignored, so printing still goes ahead.
-                    rKey.SetValue(exeName, exportfileName, RegistryValueKind.String)
+                    rKey.SetValue(exeName, pdffileName, RegistryValueKind.String)
                 Catch ex As Exception
                     'SILENT
                 End Try
@@ -174,7 +174,7 @@ Module modMain
                 ' get the associated print filename as a key name value...
                 Dim exeName As String = currentProcess.MainModule.FileName
                 Try
-                    rKey.SetValue(exeName, exportfileName, RegistryValueKind.String)
+                    rKey.SetValue(exeName, pdffileName, RegistryValueKind.String)
                 Catch ex As Exception
                     'SILENT
                 End Try
